@@ -20,7 +20,6 @@ Public Class MainForm
         Next
         RateList.Items.AddRange({SL_441, SL_480})
         Controls.Add(panel)
-        Text = ProductName
         Width = 480 : Height = 340
     End Sub
 
@@ -61,7 +60,6 @@ Public Class MainForm
             Dim wave As New WaveFile(SplitFile.Text, RateList.Text)
             Dim positions = wave.SplitPositions(Level, RatioBox.Text, TimeBox.Text)
             If positions.Count = CNT_MIN Then Throw New Exception(ERR_MSG_009)
-            ' The count stays in view.
             Dim songs = DISC_PROCS_005 & positions.Count + CNT_STEP & DISC_PROCS_006
             ShowStatus(songs & DISC_PROCS_008)
             wave.Write(SplitFile.Text, positions)

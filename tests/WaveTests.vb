@@ -17,16 +17,17 @@ Public Class WaveTests
     <Fact>
     Public Sub SplitsAtTheGapsFromTheWindow()
         Dim path = Wave(0, 5, 15, 5, 15, 5), source = IO.File.ReadAllBytes(path)
-        Using form As New MainForm
-            form.Show()
-            form.RateList.SelectedIndex = 0
-            form.SilentFile.Text = Wave(10)
-            form.SplitFile.Text = path
-            form.SampleButton.PerformClick()
-            Assert.Equal(DISC_PROCS_003, form.Status.Text)
-            form.SplitButton.PerformClick()
-            Assert.Equal(DISC_PROCS_005 & 3 & DISC_PROCS_006 & DISC_PROCS_009, form.Status.Text)
-        End Using
+        Dim form As New MainForm, closer As New Windows.Forms.Timer With {.Enabled = True}
+        ' Ends the message box of a failed job.
+        AddHandler closer.Tick, Sub() Windows.Forms.Application.ExitThread()
+        form.Show()
+        form.RateList.SelectedIndex = 0
+        form.SilentFile.Text = Wave(10)
+        form.SplitFile.Text = path
+        form.SampleButton.PerformClick()
+        Assert.Equal(DISC_PROCS_003, form.Status.Text)
+        form.SplitButton.PerformClick()
+        Assert.Equal(DISC_PROCS_005 & 3 & DISC_PROCS_006 & DISC_PROCS_009, form.Status.Text)
         Dim bounds = {0, 12, 32, 45}
         For n = 1 To 3
             Dim song = IO.File.ReadAllBytes(path.Replace(".wav", "-0" & n & ".wav"))
@@ -36,8 +37,7 @@ Public Class WaveTests
 
     <Fact>
     Public Sub SplitsOnlyLongGapsBetweenSounds()
-        Dim positions = New WaveFile(Wave(15, 5, 11, 5, 12, 5, 15), Rate).SplitPositions({50, 50}, 1.4, 1.2)
-        Assert.Equal({(36 + 6) * Block}, positions)
+        Assert.Equal({(36 + 6) * Block}, New WaveFile(Wave(15, 5, 11, 5, 12, 5, 15), Rate).SplitPositions({50, 50}, 1.4, 1.2))
     End Sub
 
     <Theory>
